@@ -1,0 +1,41 @@
+Imports vb = Microsoft.VisualBasic
+
+Public Class Dialog1
+
+    Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
+        Me.DialogResult = DialogResult.OK
+
+        Dim wini As New INIWrapper
+        Dim appdata As String = System.Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData)
+        ' Dir returns an empty string when the folder is missing and also when it holds no plain
+        ' files; MkDir then fails on the existing folder, hence the Try.
+        If vb.Len(vb.Dir(appdata & "\ScanAttach\", FileAttribute.Normal)) < 1 Then
+            Try
+                vb.MkDir(appdata & "\ScanAttach")
+            Catch
+                MsgBox("eula section: no scanattach subfolder under local application data")
+            End Try
+        End If
+        ' Accept and decline both write EULA/ACCEPTED, so the last button pressed wins.
+        wini.WriteINIValue(appdata & "\ScanAttach\ScanAttach.ini", "EULA", "ACCEPTED", "YES")
+
+        Me.Close()
+    End Sub
+
+    Private Sub Cancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cancel_Button.Click
+        Me.DialogResult = DialogResult.Cancel
+
+        Dim wini As New INIWrapper
+        Dim appdata As String = System.Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData)
+        If vb.Len(vb.Dir(appdata & "\ScanAttach\", FileAttribute.Normal)) < 1 Then
+            Try
+                vb.MkDir(appdata & "\ScanAttach")
+            Catch
+            End Try
+        End If
+        wini.WriteINIValue(appdata & "\ScanAttach\ScanAttach.ini", "EULA", "ACCEPTED", "NO")
+
+        Me.Close()
+    End Sub
+
+End Class

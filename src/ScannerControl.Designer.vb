@@ -1,0 +1,55 @@
+Partial Class ScannerControl
+	Inherits System.Windows.Forms.Form
+
+	Friend WithEvents OsSkin1 As SkinSoft.OSSkin.OSSkin
+	Friend WithEvents ToolStrip1 As System.Windows.Forms.ToolStrip
+	Private WithEvents tbSkins As System.Windows.Forms.ToolStripDropDownButton
+	Private WithEvents windowsXPToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+	Private WithEvents toolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+	Private WithEvents toolStripMenuItem2 As System.Windows.Forms.ToolStripMenuItem
+	Private WithEvents toolStripMenuItem3 As System.Windows.Forms.ToolStripMenuItem
+	Private WithEvents toolStripMenuItem4 As System.Windows.Forms.ToolStripMenuItem
+	Private WithEvents windowsVistaToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+	Private WithEvents basicToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+	Private WithEvents blackToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+	Private WithEvents silverToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+	Private WithEvents windowsAeroToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+	Private WithEvents aeroSilverToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+	Private WithEvents aeroBlueToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+	Private WithEvents aeroBlackToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+	Private WithEvents macOSXToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+	Private WithEvents toolStripMenuItem7 As System.Windows.Forms.ToolStripMenuItem
+	Private WithEvents toolStripMenuItem8 As System.Windows.Forms.ToolStripMenuItem
+	Private WithEvents toolStripMenuItem9 As System.Windows.Forms.ToolStripMenuItem
+	Private WithEvents greenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+	Private WithEvents khakiToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+	Private WithEvents officeToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+	Private WithEvents toolStripMenuItem5 As System.Windows.Forms.ToolStripMenuItem
+	Private WithEvents toolStripMenuItem6 As System.Windows.Forms.ToolStripMenuItem
+	Private WithEvents office2007SilverToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+	Friend WithEvents cbLanguage As System.Windows.Forms.ComboBox
+	Friend WithEvents Panel1 As System.Windows.Forms.Panel
+	Friend WithEvents cbAttach As System.Windows.Forms.Button
+	Friend WithEvents Btscan As System.Windows.Forms.Button
+	Public WithEvents frmDeleteImage As System.Windows.Forms.GroupBox
+	Public WithEvents cmdRemoveAllImages As System.Windows.Forms.Button
+	Public WithEvents cmdRemoveCurrentImage As System.Windows.Forms.Button
+	Public WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+	Public WithEvents txtCurrentImage As System.Windows.Forms.TextBox
+	Public WithEvents cmdPre As System.Windows.Forms.Button
+	Public WithEvents cmdFirst As System.Windows.Forms.Button
+	Public WithEvents txtTotalImage As System.Windows.Forms.TextBox
+	Public WithEvents cmdNext As System.Windows.Forms.Button
+	Public WithEvents cmdLast As System.Windows.Forms.Button
+	Public WithEvents cmdHand As System.Windows.Forms.Button
+	Public WithEvents Label1 As System.Windows.Forms.Label
+	Public WithEvents cmdPointer As System.Windows.Forms.Button
+	Public WithEvents cmdFit As System.Windows.Forms.Button
+	Public WithEvents cmdFact As System.Windows.Forms.Button
+	Friend WithEvents Panel2 As System.Windows.Forms.Panel
+	Friend WithEvents frame1 As System.Windows.Forms.GroupBox
+	Friend WithEvents Panel3 As System.Windows.Forms.Panel
+	Public WithEvents frmEditImage As System.Windows.Forms.GroupBox
+	Public WithEvents cmdSwitch As System.Windows.Forms.Button
+	Public WithEvents cmdChangeImageSize As System.Windows.Forms.Button
+End Class
