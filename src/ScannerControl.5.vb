@@ -14,7 +14,7 @@ Partial Public Class ScannerControl
 
     ''' <summary>
     ''' Each skin menu item carries its skin code in Tag, and this Select maps it to an OSSkin
-    ''' style. A missing or unknown tag falls back to Office_Blue. The style's enum name is what
+    ''' style. A missing or unknown tag falls back to Office2007Blue. The style's enum name is what
     ''' gets saved, not the tag text.
     ''' </summary>
     Private Sub tbSkin_Clicked(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _
@@ -30,49 +30,49 @@ Partial Public Class ScannerControl
 
         Select Case CStr(item.Tag)
             Case "XPBLUE"
-                objStyle = SkinSoft.OSSkin.SkinStyle.XP_Blue
+                objStyle = SkinSoft.OSSkin.SkinStyle.XPBlue
                 
             Case "XPOLIVE"
-                objStyle = SkinSoft.OSSkin.SkinStyle.XP_Olive
+                objStyle = SkinSoft.OSSkin.SkinStyle.XPOlive
                 
             Case "XPSILVER"
-                objStyle = SkinSoft.OSSkin.SkinStyle.XP_Silver
+                objStyle = SkinSoft.OSSkin.SkinStyle.XPSilver
             Case "XPROYALE"
 
-                objStyle = SkinSoft.OSSkin.SkinStyle.XP_Royale
+                objStyle = SkinSoft.OSSkin.SkinStyle.XPRoyale
 
             Case "OFFICEBLUE"
-                objStyle = SkinSoft.OSSkin.SkinStyle.Office_Blue
+                objStyle = SkinSoft.OSSkin.SkinStyle.Office2007Blue
             Case "OFFICEBLACK"
-                objStyle = SkinSoft.OSSkin.SkinStyle.Office_Black
+                objStyle = SkinSoft.OSSkin.SkinStyle.Office2007Black
             Case "OFFICESILVER"
-                objStyle = SkinSoft.OSSkin.SkinStyle.Office_Silver
+                objStyle = SkinSoft.OSSkin.SkinStyle.Office2007Silver
 
             Case "VISTABASIC"
-                objStyle = SkinSoft.OSSkin.SkinStyle.Vista_Basic
+                objStyle = SkinSoft.OSSkin.SkinStyle.VistaBlue
             Case "VISTABLACK"
-                objStyle = SkinSoft.OSSkin.SkinStyle.Vista_Black
+                objStyle = SkinSoft.OSSkin.SkinStyle.VistaBlack
             Case "VISTASILVER"
-                objStyle = SkinSoft.OSSkin.SkinStyle.Vista_Silver
+                objStyle = SkinSoft.OSSkin.SkinStyle.VistaSilver
 
             Case "AEROBLUE"
-                objStyle = SkinSoft.OSSkin.SkinStyle.Office2007_Aero_Blue
+                objStyle = SkinSoft.OSSkin.SkinStyle.AeroBlue
             Case "AEROBLACK"
-                objStyle = SkinSoft.OSSkin.SkinStyle.Office2007_Aero_Black
+                objStyle = SkinSoft.OSSkin.SkinStyle.AeroBlack
             Case "AEROSILVER"
-                objStyle = SkinSoft.OSSkin.SkinStyle.Office2007_Aero_Silver
+                objStyle = SkinSoft.OSSkin.SkinStyle.AeroSilver
             Case "OSXTIGER"
-                objStyle = SkinSoft.OSSkin.SkinStyle.OSX_Tiger
+                objStyle = SkinSoft.OSSkin.SkinStyle.MacOSXTiger
             Case "OSXPANTHER"
-                objStyle = SkinSoft.OSSkin.SkinStyle.OSX_Panther
+                objStyle = SkinSoft.OSSkin.SkinStyle.MacOSXPanther
             Case "OSXLEOPARD"
-                objStyle = SkinSoft.OSSkin.SkinStyle.osx_leopard
+                objStyle = SkinSoft.OSSkin.SkinStyle.MacOSXLeopard
             Case "OSXITUNES"
-                objStyle = SkinSoft.OSSkin.SkinStyle.OSX_iTunes
+                objStyle = SkinSoft.OSSkin.SkinStyle.MacOSXiTunes
             Case "OSXBRUSHED"
-                objStyle = SkinSoft.OSSkin.SkinStyle.OSX_Brushed
+                objStyle = SkinSoft.OSSkin.SkinStyle.MacOSXBrushed
             Case Else
-                objStyle = SkinSoft.OSSkin.SkinStyle.Office_Blue
+                objStyle = SkinSoft.OSSkin.SkinStyle.Office2007Blue
         End Select
 
         ' The new style is set and the skin is refreshed before the save is attempted, so the skin
@@ -95,7 +95,7 @@ Partial Public Class ScannerControl
                 End Try
             End If
             ' The file is ScanAttach.ini, and the skin is stored in section Skin, key Val, as the
-            ' enum name, for example "Office_Blue".
+            ' enum name, for example "Office2007Blue".
             INIWrapper.WriteINIValue(sINIFolder & "\ScanAttach\" + "ScanAttach.ini", "Skin", "Val", objStyle.ToString())
         Catch
             ' Any failure while saving is reported, and the skin already applied on screen stays

@@ -1,0 +1,4 @@
+Partial Class ScannerControl
+    Private Sub InitializeComponent()
+    End Sub
+End Class

@@ -1,0 +1,4 @@
+Module OutlookHost
+    Sub Main()
+    End Sub
+End Module
