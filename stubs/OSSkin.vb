@@ -31,13 +31,6 @@ Namespace SkinSoft.OSSkin
         ' Each painted control's own colours, given back by Shutdown.
         Private ReadOnly ownColours As New Dictionary(Of Control, Color())
 
-        Public Sub New()
-        End Sub
-
-        Public Sub New(ByVal container As System.ComponentModel.IContainer)
-            container.Add(Me)
-        End Sub
-
         Private Shared Function BackColorOf(ByVal style As SkinStyle) As Color
             Select Case style
                 Case SkinStyle.XPBlue : Return Color.FromArgb(196, 215, 247)

@@ -1,4 +1,0 @@
-Partial Class ScannerControl
-    Private Sub InitializeComponent()
-    End Sub
-End Class
