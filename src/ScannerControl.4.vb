@@ -494,11 +494,11 @@ Partial Public Class ScannerControl
                     ' item.
                     Items.Save()
                     ' Releases the COM references at once rather than waiting for garbage
-                    ' collection.
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(eItem)
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(oAttachs)
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(Items)
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(newInspect)
+                    ' collection; objects that aren't COM wrappers have nothing to release.
+                    If System.Runtime.InteropServices.Marshal.IsComObject(eItem) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(eItem)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(oAttachs) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oAttachs)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(Items) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(Items)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(newInspect) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(newInspect)
                     cw("1 page end ", "")
                 Else
                     'ImageCount>=2
@@ -578,7 +578,7 @@ Partial Public Class ScannerControl
                         Items.Save()
                         ' eItem is reassigned on each pass, so it is released inside the loop; the
                         ' other references are released once after it.
-                        System.Runtime.InteropServices.Marshal.ReleaseComObject(eItem)
+                        If System.Runtime.InteropServices.Marshal.IsComObject(eItem) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(eItem)
                         ' Leaves the loop after the first attachment when a multi-page file was
                         ' written, so the combined file is attached once and no single-page files
                         ' follow.
@@ -591,9 +591,9 @@ Partial Public Class ScannerControl
                     Next
 
 
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(oAttachs)
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(Items)
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(newInspect)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(oAttachs) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oAttachs)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(Items) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(Items)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(newInspect) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(newInspect)
                     cw("1+ page end", "")
                 End If
                 ' Both buffers are emptied after attaching so the next session starts with no

@@ -61,6 +61,7 @@ Public Module Ui
         Eula = "accept"
         Dim failure As Exception = Nothing
         host.Invoke(New Action(Sub()
+                                   Thread.CurrentThread.CurrentUICulture = Globalization.CultureInfo.InvariantCulture
                                    Try
                                        body()
                                    Catch ex As Exception
