@@ -14,6 +14,7 @@ Public Module Ui
 
     Private uiThread As Thread
     Private host As Form
+    Private deadline As Date = Date.MaxValue
 
     Private Sub Start()
         If uiThread IsNot Nothing Then Exit Sub
@@ -35,7 +36,11 @@ Public Module Ui
 
     Private Sub CloseBoxes(ByVal sender As Object, ByVal e As EventArgs)
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-            If f.GetType().Name = "MessageBoxForm" Then
+            If Now > deadline AndAlso f IsNot host Then
+                ' A test that waits on a window nobody closes: end it, so the run goes on.
+                Messages.Add("timed out on " & f.Text)
+                f.Close()
+            ElseIf f.GetType().Name = "MessageBoxForm" Then
                 Messages.Add(CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)))
                 f.Close()
             ElseIf TypeOf f Is ScanAttach.Dialog1 AndAlso Eula <> "" Then
@@ -57,9 +62,15 @@ Public Module Ui
         Environment.SetEnvironmentVariable("XDG_DATA_HOME", AppData)
         Environment.SetEnvironmentVariable("XDG_PICTURES_DIR", Pictures)
         Environment.SetEnvironmentVariable("XDG_TEMPLATES_DIR", Templates)
+        Environment.SetEnvironmentVariable("TWAIN_SOURCES", Path.Combine(root, "scanner"))
+        Sheet(Path.Combine(root, "scanner", "Feeder", "01.png"), Color.Red)
+        Sheet(Path.Combine(root, "scanner", "Feeder", "02.png"), Color.Green)
+        Sheet(Path.Combine(root, "scanner", "Feeder", "03.png"), Color.Blue)
+        Sheet(Path.Combine(root, "scanner", "Flatbed", "page.png"), Color.Orange)
         Messages.Clear()
         Eula = "accept"
         Dim failure As Exception = Nothing
+        deadline = Now.AddSeconds(60)
         host.Invoke(New Action(Sub()
                                    Thread.CurrentThread.CurrentUICulture = Globalization.CultureInfo.InvariantCulture
                                    Try
@@ -72,8 +83,36 @@ Public Module Ui
                                        Next
                                    End Try
                                End Sub))
+        deadline = Date.MaxValue
         If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
     End Sub
+
+    ''' <summary>A 200 x 300 sheet at 100 dpi, in the colour, with a black bar across its top.</summary>
+    Private Sub Sheet(ByVal file As String, ByVal colour As Color)
+        Directory.CreateDirectory(Path.GetDirectoryName(file))
+        Using page As New Bitmap(200, 300)
+            Using g As Graphics = Graphics.FromImage(page)
+                g.Clear(colour)
+                g.FillRectangle(Brushes.Black, 0, 0, 200, 30)
+            End Using
+            page.SetResolution(100, 100)
+            page.Save(file, Imaging.ImageFormat.Png)
+        End Using
+    End Sub
+
+    ''' <summary>Opens the scanner window as Scan + Preview does.</summary>
+    Public Function OpenWindow() As ScanAttach.ScannerControl
+        ScanAttach.formdef.BoolNoInterface = False
+        Dim window As New ScanAttach.ScannerControl
+        window.Show()
+        Return window
+    End Function
+
+    Public ReadOnly Property Ini As String
+        Get
+            Return Path.Combine(AppData, "ScanAttach", "ScanAttach.ini")
+        End Get
+    End Property
 
     ''' <summary>Lets the message loop run until the condition holds, or fails after ten seconds.</summary>
     Public Sub PumpUntil(ByVal condition As Func(Of Boolean))
