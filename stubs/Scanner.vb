@@ -23,12 +23,9 @@ Namespace Dynamsoft.DotNet.TWAIN
         Friend Shared Function Sources() As String()
             Dim root As String = Environment.GetEnvironmentVariable("TWAIN_SOURCES")
             If String.IsNullOrEmpty(root) OrElse Not Directory.Exists(root) Then Return New String() {}
-            Dim names As New List(Of String)
-            For Each folder As String In Directory.GetDirectories(root)
-                names.Add(Path.GetFileName(folder.TrimEnd(Path.DirectorySeparatorChar)))
-            Next
-            names.Sort(StringComparer.Ordinal)
-            Return names.ToArray()
+            Dim names As String() = Array.ConvertAll(Directory.GetDirectories(root), Function(d) Path.GetFileName(d))
+            Array.Sort(names, StringComparer.Ordinal)
+            Return names
         End Function
 
         ''' <summary>The sheet files of a source, in name order.</summary>
