@@ -818,6 +818,7 @@ Partial Class ScannerControl
         Me.Panel3.ResumeLayout(False)
         Me.frame1.ResumeLayout(False)
         Me.GroupBox2.ResumeLayout(False)
+        Me.GroupBox2.PerformLayout()
         Me.frmSaveImage.ResumeLayout(False)
         Me.frmSaveImage.PerformLayout()
         Me.frmPixelType.ResumeLayout(False)

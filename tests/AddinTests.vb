@@ -71,4 +71,51 @@ Public Class AddinTests
                End Sub)
     End Sub
 
+    ''' <summary>J3 and J14 (mail side): the modal window scans at once, attaches, saves the mail and closes.</summary>
+    <Fact>
+    Public Sub RibbonScanAndAttachAttachesTheScanToTheOpenMail()
+        Ui.Run(Sub()
+                   Dim window As NewMailWindow = StartOutlook()
+                   Dim output As New StringWriter
+                   Console.SetOut(output)
+                   RibbonButton(window, 0).PerformClick()
+                   Console.SetOut(New StreamWriter(Console.OpenStandardOutput()) With {.AutoFlush = True})
+                   Dim attached As Outlook.Attachment = window.Mail.Attachments.Single()
+                   Assert.Equal("Scan.pdf", attached.FileName)
+                   Assert.Equal(New FileInfo(Path.Combine(Ui.Pictures, "Scan.pdf")).Length, attached.Size)
+                   Assert.Contains("Scan.pdf", output.ToString())
+                   Assert.Equal({"Scan.pdf (" & attached.Size & " bytes)"}, window.AttachmentList.Items.Cast(Of String))
+                   Assert.False(Application.OpenForms.OfType(Of ScanAttach.ScannerControl).Any())
+                   Assert.DoesNotContain(Ui.Messages, Function(m) m.StartsWith("timed out"))
+               End Sub)
+    End Sub
+
+    ''' <summary>J4: the posted message opens the window modeless, with nothing scanned yet.</summary>
+    <Fact>
+    Public Sub RibbonScanAndPreviewOpensTheWindowWithoutScanning()
+        Ui.Run(Sub()
+                   Dim window As NewMailWindow = StartOutlook()
+                   RibbonButton(window, 1).PerformClick()
+                   Assert.False(Application.OpenForms.OfType(Of ScanAttach.ScannerControl).Any())
+                   Ui.PumpUntil(Function() Application.OpenForms.OfType(Of ScanAttach.ScannerControl).Any())
+                   Dim scanner As ScanAttach.ScannerControl = Application.OpenForms.OfType(Of ScanAttach.ScannerControl).Single()
+                   Assert.False(scanner.Modal)
+                   Assert.Equal(0, scanner.WebTwainThum2.HowManyImagesInBuffer)
+               End Sub)
+    End Sub
+
+    ''' <summary>J5: the toolbar buttons post 2222 (scan and attach) and 1111 (preview).</summary>
+    <Fact>
+    Public Sub ToolbarButtonsScanAndAttachOrPreview()
+        Ui.Run(Sub()
+                   Dim window As NewMailWindow = StartOutlook()
+                   window.Toolbar.Items(0).PerformClick()
+                   Ui.PumpUntil(Function() window.Mail.Attachments.Count = 1)
+                   Ui.PumpUntil(Function() Not Application.OpenForms.OfType(Of ScanAttach.ScannerControl).Any())
+                   window.Toolbar.Items(1).PerformClick()
+                   Ui.PumpUntil(Function() Application.OpenForms.OfType(Of ScanAttach.ScannerControl).Any())
+                   Assert.Equal(1, window.Mail.Attachments.Count)
+               End Sub)
+    End Sub
+
 End Class

@@ -1,6 +1,8 @@
 Imports System.IO
 Imports System.Threading
 
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' Runs test bodies on one window thread with its own message loop, as the add-in runs inside
 ''' Outlook's; gives every run fresh folders for local application data, Pictures and Templates;
