@@ -89,15 +89,16 @@ Public Module Ui
         If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
     End Sub
 
-    ''' <summary>A 200 x 300 sheet at 100 dpi, in the colour, with a black bar across its top.</summary>
+    ''' <summary>A 192 x 288 sheet at 96 dpi (the dpi libgdiplus gives PNG files), so 200 x 300 pixels at 100 dpi,
+    ''' in the colour, with black bars across its top and down its left.</summary>
     Private Sub Sheet(ByVal file As String, ByVal colour As Color)
         Directory.CreateDirectory(Path.GetDirectoryName(file))
-        Using page As New Bitmap(200, 300)
+        Using page As New Bitmap(192, 288)
             Using g As Graphics = Graphics.FromImage(page)
                 g.Clear(colour)
-                g.FillRectangle(Brushes.Black, 0, 0, 200, 30)
+                g.FillRectangle(Brushes.Black, 0, 0, 192, 29)
+                g.FillRectangle(Brushes.Black, 0, 0, 19, 288)
             End Using
-            page.SetResolution(100, 100)
             page.Save(file, Imaging.ImageFormat.Png)
         End Using
     End Sub
