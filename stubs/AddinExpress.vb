@@ -21,7 +21,6 @@ Namespace AddinExpress.MSO
     End Enum
 
     Public Interface IRibbonControl
-        ReadOnly Property Id As String
     End Interface
 
     Public Class ADXSendMessageEventArgs
@@ -158,7 +157,7 @@ Namespace AddinExpress.MSO
         Inherits ADXComponent
         Implements IRibbonControl
 
-        Public Property Id As String Implements IRibbonControl.Id
+        Public Property Id As String
         Public Property Description As String
         Public Property Image As Integer
         Public Property ImageList As ImageList

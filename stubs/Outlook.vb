@@ -71,12 +71,6 @@ Namespace Outlook
             Return item
         End Function
 
-        Public ReadOnly Property Count As Integer
-            Get
-                Return items.Count
-            End Get
-        End Property
-
         Public Function GetEnumerator() As IEnumerator(Of Attachment) Implements IEnumerable(Of Attachment).GetEnumerator
             Return items.GetEnumerator()
         End Function

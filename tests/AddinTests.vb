@@ -110,11 +110,11 @@ Public Class AddinTests
         Ui.Run(Sub()
                    Dim window As NewMailWindow = StartOutlook()
                    window.Toolbar.Items(0).PerformClick()
-                   Ui.PumpUntil(Function() window.Mail.Attachments.Count = 1)
+                   Ui.PumpUntil(Function() window.Mail.Attachments.Count() = 1)
                    Ui.PumpUntil(Function() Not Application.OpenForms.OfType(Of ScanAttach.ScannerControl).Any())
                    window.Toolbar.Items(1).PerformClick()
                    Ui.PumpUntil(Function() Application.OpenForms.OfType(Of ScanAttach.ScannerControl).Any())
-                   Assert.Equal(1, window.Mail.Attachments.Count)
+                   Assert.Single(window.Mail.Attachments)
                End Sub)
     End Sub
 
