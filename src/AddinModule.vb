@@ -213,7 +213,9 @@ Public Class AddinModule
       formdef.OL = OutlookApp
 
       ' Assigning a new instance to this WithEvents field rebinds ScanDoneSignal_Done to that
-      ' instance. The dialog shown below is a separate instance kept in formdef.ScannerControl.
+      ' instance; the one it replaces is disposed. The dialog shown below is a separate instance
+      ' kept in formdef.ScannerControl, disposed once it closes.
+      If ScanDoneSignal IsNot Nothing Then ScanDoneSignal.Dispose()
       ScanDoneSignal = New ScannerControl()
 
       Dim frm As ScannerControl = New ScannerControl()
@@ -222,11 +224,13 @@ Public Class AddinModule
       ' is shown, and the preview path sets it to False.
       formdef.BoolNoInterface = True
       Try
-        ' ShowDialog blocks until the scanner form closes, and any exception from it is discarded
+        ' ShowDialog blocks until the scanner form closes, and any exception from it is shown
         ' here.
         formdef.ScannerControl.ShowDialog()
       Catch
+        MsgBox(Err.Number.ToString & " " & Err.Description.ToString)
       End Try
+      frm.Dispose()
     End If
 
   End Sub
@@ -347,6 +351,7 @@ Public Class AddinModule
       Else
         formdef.OL = OutlookApp
 
+        If ScanDoneSignal IsNot Nothing Then ScanDoneSignal.Dispose()
         ScanDoneSignal = New ScannerControl()
 
         Dim frm As ScannerControl = New ScannerControl()
@@ -355,6 +360,7 @@ Public Class AddinModule
         ' This ShowDialog has no Try, unlike the ribbon path, so its exceptions reach the message
         ' handler.
         formdef.ScannerControl.ShowDialog()
+        frm.Dispose()
 
       End If
     End If

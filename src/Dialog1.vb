@@ -7,9 +7,8 @@ Public Class Dialog1
 
         Dim wini As New INIWrapper
         Dim appdata As String = System.Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData)
-        ' Dir returns an empty string when the folder is missing and also when it holds no plain
-        ' files; MkDir then fails on the existing folder, hence the Try.
-        If vb.Len(vb.Dir(appdata & "\ScanAttach\", FileAttribute.Normal)) < 1 Then
+        ' Dir returns an empty string only when the folder is missing; a failing MkDir is reported.
+        If vb.Len(vb.Dir(appdata & "\ScanAttach", FileAttribute.Directory)) < 1 Then
             Try
                 vb.MkDir(appdata & "\ScanAttach")
             Catch

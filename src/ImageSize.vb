@@ -14,28 +14,32 @@ Friend Class ImageSize
     End Sub
 
     Private Sub cmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOK.Click
-        If iOption = 0 Then
-            ' CShort accepts -32768 to 32767 and throws on other or non-numeric text. Combo index
-            ' 0..2 maps to enum values 1..3, e.g. Bicubic at index 2 gives 3; with nothing
-            ' selected the cast gets 0.
-            formdef.ScannerControl.WebTwainThum2.ChangeImageSize(formdef.ScannerControl.WebTwainThum2.CurrentImageIndexInBuffer, CInt(CShort(txtNewWidth.Text)), CInt(CShort(txtNewHeight.Text)), CType((cmbImterpolation.SelectedIndex + 1), Dynamsoft.DotNet.TWAIN.Enums.DWTInterpolationMethod))
+        Try
+            If iOption = 0 Then
+                ' CShort accepts -32768 to 32767 and throws on other or non-numeric text; the Catch
+                ' shows the error and the dialog stays open. Combo index 0..2 maps to enum values
+                ' 1..3, e.g. Bicubic at index 2 gives 3; with nothing selected the cast gets 0.
+                formdef.ScannerControl.WebTwainThum2.ChangeImageSize(formdef.ScannerControl.WebTwainThum2.CurrentImageIndexInBuffer, CInt(CShort(txtNewWidth.Text)), CInt(CShort(txtNewHeight.Text)), CType((cmbImterpolation.SelectedIndex + 1), Dynamsoft.DotNet.TWAIN.Enums.DWTInterpolationMethod))
 
-            ' The resized image reaches Twain2 through the clipboard; clearing before and after
-            ' keeps other data out, and the user's clipboard ends up empty.
-            My.Computer.Clipboard.Clear()
-            formdef.ScannerControl.WebTwainThum2.CopyToClipboard(formdef.ScannerControl.WebTwainThum2.CurrentImageIndexInBuffer)
-            formdef.ScannerControl.Twain2.RemoveAllImages()
-            formdef.ScannerControl.Twain2.LoadDibFromClipboard()
-            My.Computer.Clipboard.Clear()
+                ' The resized image reaches Twain2 through the clipboard; clearing before and after
+                ' keeps other data out, and the user's clipboard ends up empty.
+                My.Computer.Clipboard.Clear()
+                formdef.ScannerControl.WebTwainThum2.CopyToClipboard(formdef.ScannerControl.WebTwainThum2.CurrentImageIndexInBuffer)
+                formdef.ScannerControl.Twain2.RemoveAllImages()
+                formdef.ScannerControl.Twain2.LoadDibFromClipboard()
+                My.Computer.Clipboard.Clear()
 
-        End If
+            End If
 
-        If iOption = 1 Then
-            MsgBox(formdef.ScannerControl.WebTwainThum2.GetImageSize(formdef.ScannerControl.WebTwainThum2.CurrentImageIndexInBuffer, CInt(CShort(txtNewWidth.Text)), CInt(CShort(txtNewHeight.Text))), MsgBoxStyle.OkOnly, "Image Size")
-        End If
+            If iOption = 1 Then
+                MsgBox(formdef.ScannerControl.WebTwainThum2.GetImageSize(formdef.ScannerControl.WebTwainThum2.CurrentImageIndexInBuffer, CInt(CShort(txtNewWidth.Text)), CInt(CShort(txtNewHeight.Text))), MsgBoxStyle.OkOnly, "Image Size")
+            End If
 
-        Me.Hide()
-        formdef.ScannerControl.Show()
+            Me.Hide()
+            formdef.ScannerControl.Show()
+        Catch
+            MsgBox(Err.Number.ToString + " " + Err.Description.ToString)
+        End Try
     End Sub
 
     ''' <summary>

@@ -37,7 +37,7 @@ Module ModLicentie
 
 	Sub cw(ByVal txt As String, Optional ByVal var As String = "")
 		Dim folder As String = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData)
-		If Len(Dir(folder & "\ScanAttach\", vbNormal)) < 1 Then
+		If Len(Dir(folder & "\ScanAttach", vbDirectory)) < 1 Then
 			Try
 				MkDir(folder & "\ScanAttach")
 			Catch

@@ -22,7 +22,7 @@ Partial Public Class ScannerControl
 
             'create the files needed if they don't already exist
 
-            If Len(Dir(myAppDataFolder & "\ScanAttach\", FileAttribute.Normal)) < 1 Then
+            If Len(Dir(myAppDataFolder & "\ScanAttach", FileAttribute.Directory)) < 1 Then
 
                 Try
                     MkDir(myAppDataFolder & "\ScanAttach")
@@ -221,10 +221,10 @@ Partial Public Class ScannerControl
 
             Try
                 ' The ini string is converted implicitly. An empty, non-numeric or out-of-range
-                ' value throws and selects source 1 instead.
+                ' value throws and selects source 1 instead, or the last one when there are fewer.
                 cmbSource.SelectedIndex = INIWrapper.GetINIValue(myAppDataFolder & "\ScanAttach\ScanAttach.ini", "Source", "Val")
             Catch
-                cmbSource.SelectedIndex = 1
+                cmbSource.SelectedIndex = Math.Min(1, cmbSource.Items.Count - 1)
             End Try
 
             If INIWrapper.GetINIValue(myAppDataFolder & "\ScanAttach\ScanAttach.ini", "BitDepth", "Val") = "BW" Then
@@ -309,9 +309,10 @@ Partial Public Class ScannerControl
                             If formString = "PDF" Then
                                 optPDF.Checked = True
                             Else
-                                ' A missing or unknown format falls back to PDF.
+                                ' A missing or unknown format falls back to multi-page PDF.
                                 optPDF.Checked = True
                                 boolIfPDF = True
+                                chkMultiPagePDF.Checked = boolIfPDF
                             End If
                         End If
                     End If

@@ -72,6 +72,8 @@ Partial Public Class ScannerControl
 
                 If cmdFact.Enabled = True Then
                     cmdFit.Enabled = False
+                Else
+                    cmdFit.Enabled = True
                 End If
 
                 If cmdPointer.Enabled = False Then
@@ -580,10 +582,11 @@ Partial Public Class ScannerControl
                         ' other references are released once after it.
                         If System.Runtime.InteropServices.Marshal.IsComObject(eItem) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(eItem)
                         ' Leaves the loop after the first attachment when a multi-page file was
-                        ' written, so the combined file is attached once and no single-page files
-                        ' follow.
+                        ' written (PDF being whatever format is not BMP, JPEG, PNG or TIFF, as in
+                        ' the save above), so the combined file is attached once and no single-page
+                        ' files follow.
                         If (chkMultiPageTIFF.CheckState = CheckState.Checked) And optTIFF.Checked _
-                            Or (chkMultiPagePDF.CheckState = CheckState.Checked) And optPDF.Checked _
+                            Or (chkMultiPagePDF.CheckState = CheckState.Checked) And Not (optBMP.Checked Or optJPEG.Checked Or optPNG.Checked Or optTIFF.Checked) _
                         Then
                             Exit For
                         End If

@@ -86,7 +86,7 @@ Partial Public Class ScannerControl
             sINIFolder = System.Environment.GetFolderPath(System.Environment.SpecialFolder.LocalApplicationData)
             ' An empty result from Dir is taken to mean the ScanAttach folder is absent. A failing
             ' MkDir only shows a message, and the INI write below is still attempted.
-            If Len(Dir(sINIFolder + "\ScanAttach\", FileAttribute.Normal)) < 1 Then
+            If Len(Dir(sINIFolder + "\ScanAttach", FileAttribute.Directory)) < 1 Then
                 ' Directory does not exist
                 Try
                     MkDir(sINIFolder + "\ScanAttach")
@@ -128,7 +128,7 @@ Partial Public Class ScannerControl
                 ''save setting in local application folder
                 objINI = New INIWrapper
                 sINIFolder = System.Environment.GetFolderPath(System.Environment.SpecialFolder.LocalApplicationData)
-                If Len(Dir(sINIFolder + "\ScanAttach\", FileAttribute.Normal)) < 1 Then
+                If Len(Dir(sINIFolder + "\ScanAttach", FileAttribute.Directory)) < 1 Then
                     ' Directory does not exist
                     Try
                         MkDir(sINIFolder + "\ScanAttach")

@@ -48,7 +48,7 @@ Friend Class Switch
 
         objINI = New INIWrapper
         sINIFolder = System.Environment.GetFolderPath(System.Environment.SpecialFolder.LocalApplicationData)
-        If Len(Dir(sINIFolder + "\ScanAttach\", FileAttribute.Normal)) < 1 Then
+        If Len(Dir(sINIFolder + "\ScanAttach", FileAttribute.Directory)) < 1 Then
             ' Directory does not exist
             Try
                 MkDir(sINIFolder + "\ScanAttach")

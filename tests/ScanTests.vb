@@ -154,6 +154,10 @@ Public Class ScanTests
                    window.cmdChangeImageSize.PerformClick()
                    Dim dialog As ImageSize = Application.OpenForms.OfType(Of ImageSize).Single()
                    Assert.False(window.Visible)
+                   dialog.txtNewWidth.Text = "abc"
+                   dialog.cmdOK.PerformClick()
+                   Assert.True(dialog.Visible)
+                   Assert.Equal(New Size(200, 300), Current(window).Size)
                    dialog.txtNewWidth.Text = "100"
                    dialog.txtNewHeight.Text = "120"
                    dialog.cmbImterpolation.SelectedIndex = 2

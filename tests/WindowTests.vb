@@ -46,6 +46,17 @@ Public Class WindowTests
     End Sub
 
     <Fact>
+    Public Sub FirstUseWithOneSourceSelectsItAndLoadsTheOtherSettings()
+        Ui.Run(Sub()
+                   Directory.Delete(Path.Combine(Environment.GetEnvironmentVariable("TWAIN_SOURCES"), "Flatbed"), True)
+                   Dim window As ScannerControl = Ui.OpenWindow()
+                   Assert.Equal(0, window.cmbSource.SelectedIndex)
+                   Assert.Equal({"Scan", "English"}, {window.Txtname.Text, window.cbLanguage.Text})
+                   Assert.True(window.optPDF.Checked)
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub ChosenSkinIsAppliedAndRestored()
         Ui.Run(Sub()
                    Dim window As ScannerControl = Ui.OpenWindow()
