@@ -12,18 +12,11 @@ Public Class INIWrapper
     ''' </summary>
     Public Shared Function GetINIValue(ByVal sFile As String, ByVal sSection As String, ByVal sKey As String) As String
         If Not File.Exists(sFile) Then Return ""
-        Dim sCurrent As String = ""
-        For Each sLine As String In File.ReadAllLines(sFile)
-            sLine = sLine.Trim()
-            If sLine.StartsWith("[") AndAlso sLine.EndsWith("]") Then
-                sCurrent = sLine.Substring(1, sLine.Length - 2).Trim()
-            ElseIf String.Equals(sCurrent, sSection, StringComparison.OrdinalIgnoreCase) AndAlso sLine.Contains("=") Then
-                If String.Equals(sLine.Substring(0, sLine.IndexOf("=")).Trim(), sKey, StringComparison.OrdinalIgnoreCase) Then
-                    Return sLine.Substring(sLine.IndexOf("=") + 1).Trim()
-                End If
-            End If
-        Next
-        Return ""
+        Dim lines As String() = File.ReadAllLines(sFile)
+        Dim iSectionEnd As Integer
+        Dim i As Integer = FindKey(lines, sSection, sKey, iSectionEnd)
+        If i < 0 Then Return ""
+        Return lines(i).Substring(lines(i).IndexOf("=") + 1).Trim()
     End Function
 
     ''' <summary>
@@ -32,27 +25,37 @@ Public Class INIWrapper
     Public Shared Sub WriteINIValue(ByVal sFile As String, ByVal sSection As String, ByVal sKey As String, ByVal sValue As String)
         Dim lines As New List(Of String)
         If File.Exists(sFile) Then lines.AddRange(File.ReadAllLines(sFile))
+        Dim iSectionEnd As Integer
+        Dim i As Integer = FindKey(lines, sSection, sKey, iSectionEnd)
+        If i >= 0 Then
+            lines(i) = sKey & "=" & sValue
+        Else
+            If iSectionEnd < 0 Then
+                lines.Add("[" & sSection & "]")
+                iSectionEnd = lines.Count - 1
+            End If
+            lines.Insert(iSectionEnd + 1, sKey & "=" & sValue)
+        End If
+        File.WriteAllLines(sFile, lines)
+    End Sub
+
+    ''' <summary>
+    ''' The index of Key's first line in Section, or -1; iSectionEnd gets the section's last
+    ''' non-empty line, or -1 when the section is absent.
+    ''' </summary>
+    Private Shared Function FindKey(ByVal lines As IList(Of String), ByVal sSection As String, ByVal sKey As String, ByRef iSectionEnd As Integer) As Integer
         Dim sCurrent As String = ""
-        Dim iSectionEnd As Integer = -1
+        iSectionEnd = -1
         For i As Integer = 0 To lines.Count - 1
             Dim sLine As String = lines(i).Trim()
             If sLine.StartsWith("[") AndAlso sLine.EndsWith("]") Then
                 sCurrent = sLine.Substring(1, sLine.Length - 2).Trim()
-            ElseIf String.Equals(sCurrent, sSection, StringComparison.OrdinalIgnoreCase) Then
-                If sLine.Contains("=") AndAlso String.Equals(sLine.Substring(0, sLine.IndexOf("=")).Trim(), sKey, StringComparison.OrdinalIgnoreCase) Then
-                    lines(i) = sKey & "=" & sValue
-                    File.WriteAllLines(sFile, lines)
-                    Exit Sub
-                End If
+            ElseIf String.Equals(sCurrent, sSection, StringComparison.OrdinalIgnoreCase) AndAlso sLine.Contains("=") Then
+                If String.Equals(sLine.Substring(0, sLine.IndexOf("=")).Trim(), sKey, StringComparison.OrdinalIgnoreCase) Then Return i
             End If
             If String.Equals(sCurrent, sSection, StringComparison.OrdinalIgnoreCase) AndAlso sLine <> "" Then iSectionEnd = i
         Next
-        If iSectionEnd < 0 Then
-            lines.Add("[" & sSection & "]")
-            iSectionEnd = lines.Count - 1
-        End If
-        lines.Insert(iSectionEnd + 1, sKey & "=" & sValue)
-        File.WriteAllLines(sFile, lines)
-    End Sub
+        Return -1
+    End Function
 
 End Class
