@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Globalization
 Imports AddinExpress.MSO
 
-''' <summary>J1, J2 and the trial check: the add-in as the Outlook stand-in registers and loads it.</summary>
+''' <summary>Registering and loading, and the trial check: the add-in as the Outlook stand-in registers and loads it.</summary>
 Public Class AddinTests
 
     Friend Shared ReadOnly AddinDll As String = GetType(ScanAttach.AddinModule).Assembly.Location
@@ -71,7 +71,7 @@ Public Class AddinTests
                End Sub)
     End Sub
 
-    ''' <summary>J3 and J14 (mail side): the modal window scans at once, attaches, saves the mail and closes.</summary>
+    ''' <summary>Ribbon Scan + Attach: the modal window scans at once, attaches, saves the mail and closes.</summary>
     <Fact>
     Public Sub RibbonScanAndAttachAttachesTheScanToTheOpenMail()
         Ui.Run(Sub()
@@ -90,7 +90,7 @@ Public Class AddinTests
                End Sub)
     End Sub
 
-    ''' <summary>J4: the posted message opens the window modeless, with nothing scanned yet.</summary>
+    ''' <summary>Ribbon Scan + Preview: the posted message opens the window modeless, with nothing scanned yet.</summary>
     <Fact>
     Public Sub RibbonScanAndPreviewOpensTheWindowWithoutScanning()
         Ui.Run(Sub()
@@ -104,7 +104,7 @@ Public Class AddinTests
                End Sub)
     End Sub
 
-    ''' <summary>J5: the toolbar buttons post 2222 (scan and attach) and 1111 (preview).</summary>
+    ''' <summary>The toolbar buttons post 2222 (scan and attach) and 1111 (preview).</summary>
     <Fact>
     Public Sub ToolbarButtonsScanAndAttachOrPreview()
         Ui.Run(Sub()

@@ -3,7 +3,7 @@ Imports System.Reflection
 Imports System.Text.RegularExpressions
 Imports ScanAttach
 
-''' <summary>J6 to J14: scanning, viewing, editing and attaching in the scanner window.</summary>
+''' <summary>Scanning, viewing, editing and attaching in the scanner window.</summary>
 Public Class ScanTests
 
     ''' <summary>Scans from source 0 (Feeder: red, green, blue sheets) or 1 (Flatbed: one orange sheet).</summary>
@@ -226,7 +226,7 @@ Public Class ScanTests
                End Sub)
     End Sub
 
-    ''' <summary>J14: files in Pictures, named from the box, one per page or one for multi-page TIFF/PDF, attached.</summary>
+    ''' <summary>Attach: files in Pictures, named from the box, one per page or one for multi-page TIFF/PDF, attached.</summary>
     <Theory>
     <InlineData("", "optPNG", False, False, "scan.png")>
     <InlineData("a name longer than thirty chars", "optJPEG", True, False, "scan1.jpg scan2.jpg scan3.jpg")>

@@ -1,7 +1,7 @@
 Imports System.IO
 Imports ScanAttach
 
-''' <summary>J15 to J19: settings, skin, language, licence agreement and resizing of the scanner window.</summary>
+''' <summary>Settings, skin, language, licence agreement and resizing of the scanner window.</summary>
 Public Class WindowTests
 
     <Fact>
