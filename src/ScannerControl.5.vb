@@ -2,7 +2,7 @@ Imports System.Threading
 Imports System.Threading.Thread
 Imports System.Globalization
 Imports System.Resources
-Imports DynamicDotNetTwain
+Imports Dynamsoft.DotNet.TWAIN
 Imports Dynamsoft.DotNet.TWAIN.Enums
 Partial Public Class ScannerControl
     Inherits System.Windows.Forms.Form
