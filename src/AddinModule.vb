@@ -52,7 +52,7 @@ Public Class AddinModule
     Me.ScanAttach.Controls.Add(Me.AdxRibbonGroup1)
     Me.ScanAttach.Id = "TabScanAttach"
     Me.ScanAttach.IdMso = "TabNewMailMessage"
-    Me.ScanAttach.Ribbons = CType(2, AddinExpress.MSO.ADXRibbons)
+    Me.ScanAttach.Ribbons = AddinExpress.MSO.ADXRibbons.msrOutlookMailCompose
     Me.ScanAttach.Tag = 345
     '
     'AdxRibbonGroup1
@@ -63,7 +63,7 @@ Public Class AddinModule
     Me.AdxRibbonGroup1.Id = "adxRibbonGroup_1a8e939e980d40b7ad6b1ec09674a785"
     Me.AdxRibbonGroup1.ImageTransparentColor = System.Drawing.Color.Transparent
     Me.AdxRibbonGroup1.InsertAfterIdMso = "GroupNames"
-    Me.AdxRibbonGroup1.Ribbons = CType(2, AddinExpress.MSO.ADXRibbons)
+    Me.AdxRibbonGroup1.Ribbons = AddinExpress.MSO.ADXRibbons.msrOutlookMailCompose
     '
     'btScanAndAttach
     '
@@ -74,7 +74,7 @@ Public Class AddinModule
     Me.btScanAndAttach.ImageList = Me.ImageList1
     Me.btScanAndAttach.ImageTransparentColor = System.Drawing.Color.Transparent
     Me.btScanAndAttach.KeyTip = "asd"
-    Me.btScanAndAttach.Ribbons = CType(2, AddinExpress.MSO.ADXRibbons)
+    Me.btScanAndAttach.Ribbons = AddinExpress.MSO.ADXRibbons.msrOutlookMailCompose
     Me.btScanAndAttach.SuperTip = "Scan and attach to message directly with last used settings."
     '
     'ImageList1
@@ -96,7 +96,7 @@ Public Class AddinModule
     Me.btScanAndPreview.ImageList = Me.ImageList1
     Me.btScanAndPreview.ImageTransparentColor = System.Drawing.Color.Transparent
     Me.btScanAndPreview.KeyTip = "zxc"
-    Me.btScanAndPreview.Ribbons = CType(2, AddinExpress.MSO.ADXRibbons)
+    Me.btScanAndPreview.Ribbons = AddinExpress.MSO.ADXRibbons.msrOutlookMailCompose
     Me.btScanAndPreview.SuperTip = "Display and edit the images before attaching"
     '
     'AdxOlInspectorCommandBar1

@@ -170,7 +170,7 @@ Partial Public Class ScannerControl
             chkMultiPagePDF.Enabled = True
             chkMultiPageTIFF.Enabled = False
             chkMultiPageTIFF.CheckState = CheckState.Unchecked
-            sImageType = &H4
+            sImageType = 4
             txtFileSize.Text = GetImageSize()
         Else
             chkMultiPagePDF.Enabled = False
@@ -198,7 +198,7 @@ Partial Public Class ScannerControl
             chkMultiPagePDF.CheckState = CheckState.Unchecked
             chkMultiPageTIFF.Enabled = False
             chkMultiPageTIFF.CheckState = CheckState.Unchecked
-            sImageType = &H0
+            sImageType = 0
             txtFileSize.Text = GetImageSize()
 
         End If

@@ -207,7 +207,7 @@ Partial Public Class ScannerControl
 
         ' Panel2 follows the form width. The scanner view is kept 3 pixels smaller than frame1 in
         ' each direction, for example a 400x300 frame gives a 397x297 view.
-        Panel2.Width = (1 * Me.Width)
+        Panel2.Width = (panel2widthratio * Me.Width)
         Twain2.Width = frame1.Width - 3
         Twain2.Height = frame1.Height - 3
     End Sub
