@@ -21,7 +21,7 @@ Partial Class ImageSize
     Private Sub InitializeComponent()
         Me.cmdCancel = New System.Windows.Forms.Button
         Me.cmdOK = New System.Windows.Forms.Button
-        Me.cmbImterpolation = New System.Windows.Forms.ComboBox
+        Me.cmbInterpolation = New System.Windows.Forms.ComboBox
         Me.txtNewHeight = New System.Windows.Forms.TextBox
         Me.txtNewWidth = New System.Windows.Forms.TextBox
         Me.Label3 = New System.Windows.Forms.Label
@@ -57,19 +57,19 @@ Partial Class ImageSize
         Me.cmdOK.Text = "OK"
         Me.cmdOK.UseVisualStyleBackColor = False
         '
-        'cmbImterpolation
+        'cmbInterpolation
         '
-        Me.cmbImterpolation.BackColor = System.Drawing.SystemColors.Window
-        Me.cmbImterpolation.Cursor = System.Windows.Forms.Cursors.Default
-        Me.cmbImterpolation.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.cmbImterpolation.Font = New System.Drawing.Font("Arial", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.cmbImterpolation.ForeColor = System.Drawing.SystemColors.WindowText
-        Me.cmbImterpolation.Items.AddRange(New Object() {"NearestNeighbor", "Bilinear", "Bicubic"})
-        Me.cmbImterpolation.Location = New System.Drawing.Point(123, 72)
-        Me.cmbImterpolation.Name = "cmbImterpolation"
-        Me.cmbImterpolation.RightToLeft = System.Windows.Forms.RightToLeft.No
-        Me.cmbImterpolation.Size = New System.Drawing.Size(121, 22)
-        Me.cmbImterpolation.TabIndex = 13
+        Me.cmbInterpolation.BackColor = System.Drawing.SystemColors.Window
+        Me.cmbInterpolation.Cursor = System.Windows.Forms.Cursors.Default
+        Me.cmbInterpolation.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cmbInterpolation.Font = New System.Drawing.Font("Arial", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.cmbInterpolation.ForeColor = System.Drawing.SystemColors.WindowText
+        Me.cmbInterpolation.Items.AddRange(New Object() {"NearestNeighbor", "Bilinear", "Bicubic"})
+        Me.cmbInterpolation.Location = New System.Drawing.Point(123, 72)
+        Me.cmbInterpolation.Name = "cmbInterpolation"
+        Me.cmbInterpolation.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.cmbInterpolation.Size = New System.Drawing.Size(121, 22)
+        Me.cmbInterpolation.TabIndex = 13
         '
         'txtNewHeight
         '
@@ -148,7 +148,7 @@ Partial Class ImageSize
         Me.ClientSize = New System.Drawing.Size(270, 148)
         Me.Controls.Add(Me.cmdCancel)
         Me.Controls.Add(Me.cmdOK)
-        Me.Controls.Add(Me.cmbImterpolation)
+        Me.Controls.Add(Me.cmbInterpolation)
         Me.Controls.Add(Me.txtNewHeight)
         Me.Controls.Add(Me.txtNewWidth)
         Me.Controls.Add(Me.Label3)
@@ -164,7 +164,7 @@ Partial Class ImageSize
     End Sub
     Public WithEvents cmdCancel As System.Windows.Forms.Button
     Public WithEvents cmdOK As System.Windows.Forms.Button
-    Public WithEvents cmbImterpolation As System.Windows.Forms.ComboBox
+    Public WithEvents cmbInterpolation As System.Windows.Forms.ComboBox
     Public WithEvents txtNewHeight As System.Windows.Forms.TextBox
     Public WithEvents txtNewWidth As System.Windows.Forms.TextBox
     Public WithEvents Label3 As System.Windows.Forms.Label

@@ -19,7 +19,7 @@ Friend Class ImageSize
                 ' CShort accepts -32768 to 32767 and throws on other or non-numeric text; the Catch
                 ' shows the error and the dialog stays open. Combo index 0..2 maps to enum values
                 ' 1..3, e.g. Bicubic at index 2 gives 3; with nothing selected the cast gets 0.
-                formdef.ScannerControl.WebTwainThum2.ChangeImageSize(formdef.ScannerControl.WebTwainThum2.CurrentImageIndexInBuffer, CInt(CShort(txtNewWidth.Text)), CInt(CShort(txtNewHeight.Text)), CType((cmbImterpolation.SelectedIndex + 1), Dynamsoft.DotNet.TWAIN.Enums.DWTInterpolationMethod))
+                formdef.ScannerControl.WebTwainThum2.ChangeImageSize(formdef.ScannerControl.WebTwainThum2.CurrentImageIndexInBuffer, CInt(CShort(txtNewWidth.Text)), CInt(CShort(txtNewHeight.Text)), CType((cmbInterpolation.SelectedIndex + 1), Dynamsoft.DotNet.TWAIN.Enums.DWTInterpolationMethod))
 
                 ' The resized image reaches Twain2 through the clipboard; clearing before and after
                 ' keeps other data out, and the user's clipboard ends up empty.

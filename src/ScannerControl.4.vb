@@ -271,8 +271,8 @@ Partial Public Class ScannerControl
         Try
             ImageSize.txtNewWidth.Text = "0"
             ImageSize.txtNewHeight.Text = "0"
-            ImageSize.cmbImterpolation.SelectedIndex = 0
-            ImageSize.cmbImterpolation.Enabled = True
+            ImageSize.cmbInterpolation.SelectedIndex = 0
+            ImageSize.cmbInterpolation.Enabled = True
             ImageSize.iOption = 0
             Me.Hide()
             ImageSize.Show()
@@ -414,10 +414,10 @@ Partial Public Class ScannerControl
         iBottom = 0
     End Sub
     Public Sub attach()
-        Dim pictuzepath As String
+        Dim picturesPath As String
         Dim bFileName As String
-        Dim Ifilter As Short
-        Dim eItem As Outlook.Attachment
+        Dim iPage As Short
+        Dim oAttachment As Outlook.Attachment
         Dim newInspect As Outlook.Inspector
         Dim oAttachs As Outlook.Attachments
 
@@ -428,7 +428,7 @@ Partial Public Class ScannerControl
             Else
                 Dim ImageCount As Short
                 ImageCount = WebTwainThum2.HowManyImagesInBuffer()
-                pictuzepath = Environment.GetFolderPath(Environment.SpecialFolder.MyPictures)
+                picturesPath = Environment.GetFolderPath(Environment.SpecialFolder.MyPictures)
 
                 If ImageCount < 2 Then
                     ' An empty name, or one longer than 30 characters, is replaced by "scan"; the
@@ -461,7 +461,7 @@ Partial Public Class ScannerControl
                             End If
                         End If
                     End If
-                    bFileName = pictuzepath + "\" + bFileName
+                    bFileName = picturesPath + "\" + bFileName
                     ' A file with the same name is deleted first so the save replaces it.
                     If IO.File.Exists(bFileName) Then
                         Kill(bFileName)
@@ -488,28 +488,28 @@ Partial Public Class ScannerControl
                     ' Attaches to whatever item the active inspector shows. CurrentItem is taken
                     ' as a MailItem, so a compose window for a mail must be active.
                     newInspect = formdef.OL.ActiveInspector()
-                    Dim Items As Outlook.MailItem
-                    Items = newInspect.CurrentItem
-                    oAttachs = Items.Attachments
-                    eItem = oAttachs.Add(bFileName, Outlook.OlAttachmentType.olByValue)
+                    Dim oMail As Outlook.MailItem
+                    oMail = newInspect.CurrentItem
+                    oAttachs = oMail.Attachments
+                    oAttachment = oAttachs.Add(bFileName, Outlook.OlAttachmentType.olByValue)
                     ' Saves the message after each attachment so the attachment is stored with the
                     ' item.
-                    Items.Save()
+                    oMail.Save()
                     ' Releases the COM references at once rather than waiting for garbage
                     ' collection; objects that aren't COM wrappers have nothing to release.
-                    If System.Runtime.InteropServices.Marshal.IsComObject(eItem) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(eItem)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(oAttachment) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oAttachment)
                     If System.Runtime.InteropServices.Marshal.IsComObject(oAttachs) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oAttachs)
-                    If System.Runtime.InteropServices.Marshal.IsComObject(Items) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(Items)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(oMail) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oMail)
                     If System.Runtime.InteropServices.Marshal.IsComObject(newInspect) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(newInspect)
                     cw("1 page end ", "")
                 Else
                     'ImageCount>=2
                     cw("1+ page start ", "")
                     newInspect = formdef.OL.ActiveInspector()
-                    Dim Items As Outlook.MailItem
+                    Dim oMail As Outlook.MailItem
 
-                    Items = newInspect.CurrentItem
-                    oAttachs = Items.Attachments
+                    oMail = newInspect.CurrentItem
+                    oAttachs = oMail.Attachments
 
                     If Len(Txtname.Text) = 0 Then
                         Txtname.Text = "scan"
@@ -519,28 +519,28 @@ Partial Public Class ScannerControl
                     End If
                     ' Each page gets its number appended. "invoice" with 3 JPEG pages gives
                     ' invoice1.jpg, invoice2.jpg and invoice3.jpg.
-                    For Ifilter = 0 To ImageCount - 1
+                    For iPage = 0 To ImageCount - 1
                         ' Moving the current index is what selects the page saved below; the
                         ' buffer ends on the last saved page.
-                        WebTwainThum2.CurrentImageIndexInBuffer = Ifilter
+                        WebTwainThum2.CurrentImageIndexInBuffer = iPage
                         If optBMP.Checked Then
-                            bFileName = Txtname.Text + CStr(Ifilter + 1) + ".bmp"
+                            bFileName = Txtname.Text + CStr(iPage + 1) + ".bmp"
                         Else
                             If optJPEG.Checked Then
-                                bFileName = Txtname.Text + CStr(Ifilter + 1) + ".jpg"
+                                bFileName = Txtname.Text + CStr(iPage + 1) + ".jpg"
                             Else
                                 If optPNG.Checked Then
-                                    bFileName = Txtname.Text + CStr(Ifilter + 1) + ".png"
+                                    bFileName = Txtname.Text + CStr(iPage + 1) + ".png"
                                 Else
                                     If optTIFF.Checked Then
-                                        bFileName = Txtname.Text + CStr(Ifilter + 1) + ".tif"
+                                        bFileName = Txtname.Text + CStr(iPage + 1) + ".tif"
                                     Else
-                                        bFileName = Txtname.Text + CStr(Ifilter + 1) + ".pdf"
+                                        bFileName = Txtname.Text + CStr(iPage + 1) + ".pdf"
                                     End If
                                 End If
                             End If
                         End If
-                        bFileName = pictuzepath + "\" + bFileName
+                        bFileName = picturesPath + "\" + bFileName
                         If IO.File.Exists(bFileName) Then
                             Kill(bFileName)
                         End If
@@ -576,11 +576,11 @@ Partial Public Class ScannerControl
                             End If
                         End If
 
-                        eItem = oAttachs.Add(bFileName, Outlook.OlAttachmentType.olByValue)
-                        Items.Save()
-                        ' eItem is reassigned on each pass, so it is released inside the loop; the
-                        ' other references are released once after it.
-                        If System.Runtime.InteropServices.Marshal.IsComObject(eItem) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(eItem)
+                        oAttachment = oAttachs.Add(bFileName, Outlook.OlAttachmentType.olByValue)
+                        oMail.Save()
+                        ' oAttachment is reassigned on each pass, so it is released inside the
+                        ' loop; the other references are released once after it.
+                        If System.Runtime.InteropServices.Marshal.IsComObject(oAttachment) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oAttachment)
                         ' Leaves the loop after the first attachment when a multi-page file was
                         ' written (PDF being whatever format is not BMP, JPEG, PNG or TIFF, as in
                         ' the save above), so the combined file is attached once and no single-page
@@ -595,7 +595,7 @@ Partial Public Class ScannerControl
 
 
                     If System.Runtime.InteropServices.Marshal.IsComObject(oAttachs) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oAttachs)
-                    If System.Runtime.InteropServices.Marshal.IsComObject(Items) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(Items)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(oMail) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oMail)
                     If System.Runtime.InteropServices.Marshal.IsComObject(newInspect) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(newInspect)
                     cw("1+ page end", "")
                 End If

@@ -160,7 +160,7 @@ Public Class ScanTests
                    Assert.Equal(New Size(200, 300), Current(window).Size)
                    dialog.txtNewWidth.Text = "100"
                    dialog.txtNewHeight.Text = "120"
-                   dialog.cmbImterpolation.SelectedIndex = 2
+                   dialog.cmbInterpolation.SelectedIndex = 2
                    dialog.cmdOK.PerformClick()
                    Assert.True(window.Visible)
                    Assert.Equal(New Size(100, 120), Current(window).Size)
