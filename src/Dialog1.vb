@@ -5,7 +5,6 @@ Public Class Dialog1
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
         Me.DialogResult = DialogResult.OK
 
-        Dim wini As New INIWrapper
         Dim appdata As String = System.Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData)
         ' Dir returns an empty string only when the folder is missing; a failing MkDir is reported.
         If vb.Len(vb.Dir(appdata & "\ScanAttach", FileAttribute.Directory)) < 1 Then
@@ -16,7 +15,7 @@ Public Class Dialog1
             End Try
         End If
         ' Accept and decline both write EULA/ACCEPTED, so the last button pressed wins.
-        wini.WriteINIValue(appdata & "\ScanAttach\ScanAttach.ini", "EULA", "ACCEPTED", "YES")
+        INIWrapper.WriteINIValue(appdata & "\ScanAttach\ScanAttach.ini", "EULA", "ACCEPTED", "YES")
 
         Me.Close()
     End Sub
@@ -24,7 +23,6 @@ Public Class Dialog1
     Private Sub Cancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cancel_Button.Click
         Me.DialogResult = DialogResult.Cancel
 
-        Dim wini As New INIWrapper
         Dim appdata As String = System.Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData)
         If vb.Len(vb.Dir(appdata & "\ScanAttach\", FileAttribute.Normal)) < 1 Then
             Try
@@ -32,7 +30,7 @@ Public Class Dialog1
             Catch
             End Try
         End If
-        wini.WriteINIValue(appdata & "\ScanAttach\ScanAttach.ini", "EULA", "ACCEPTED", "NO")
+        INIWrapper.WriteINIValue(appdata & "\ScanAttach\ScanAttach.ini", "EULA", "ACCEPTED", "NO")
 
         Me.Close()
     End Sub

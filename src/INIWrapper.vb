@@ -2,7 +2,7 @@ Imports System.IO
 
 ''' <summary>
 ''' Reads and writes a plain ini file ([Section] lines, Key=Value lines below them) in managed code.
-''' The members are shared, so they serve both the class and its instances.
+''' The members are shared: callers use them on the class.
 ''' </summary>
 Public Class INIWrapper
 

@@ -19,7 +19,7 @@ Friend Class ImageSize
                 ' CShort accepts -32768 to 32767 and throws on other or non-numeric text; the Catch
                 ' shows the error and the dialog stays open. Combo index 0..2 maps to enum values
                 ' 1..3, e.g. Bicubic at index 2 gives 3; with nothing selected the cast gets 0.
-                formdef.ScannerControl.WebTwainThum2.ChangeImageSize(formdef.ScannerControl.WebTwainThum2.CurrentImageIndexInBuffer, CInt(CShort(txtNewWidth.Text)), CInt(CShort(txtNewHeight.Text)), CType((cmbInterpolation.SelectedIndex + 1), Dynamsoft.DotNet.TWAIN.Enums.DWTInterpolationMethod))
+                formdef.ScannerControl.WebTwainThum2.ChangeImageSize(formdef.ScannerControl.WebTwainThum2.CurrentImageIndexInBuffer, CShort(txtNewWidth.Text), CShort(txtNewHeight.Text), CType((cmbInterpolation.SelectedIndex + 1), Dynamsoft.DotNet.TWAIN.Enums.DWTInterpolationMethod))
 
                 ' The resized image reaches Twain2 through the clipboard; clearing before and after
                 ' keeps other data out, and the user's clipboard ends up empty.
@@ -32,7 +32,7 @@ Friend Class ImageSize
             End If
 
             If iOption = 1 Then
-                MsgBox(formdef.ScannerControl.WebTwainThum2.GetImageSize(formdef.ScannerControl.WebTwainThum2.CurrentImageIndexInBuffer, CInt(CShort(txtNewWidth.Text)), CInt(CShort(txtNewHeight.Text))), MsgBoxStyle.OkOnly, "Image Size")
+                MsgBox(formdef.ScannerControl.WebTwainThum2.GetImageSize(formdef.ScannerControl.WebTwainThum2.CurrentImageIndexInBuffer, CShort(txtNewWidth.Text), CShort(txtNewHeight.Text)), MsgBoxStyle.OkOnly, "Image Size")
             End If
 
             Me.Hide()
@@ -86,7 +86,6 @@ Friend Class ImageSize
         ' Languages other than the five keys fall back to English.
         If Not (htUICultures.ContainsKey(sUICulture)) Then sUICulture = "en"
 
-        Dim wini As New INIWrapper
         Dim appdata As String = System.Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData)
         If vb.Len(vb.Dir(appdata & "\ScanAttach\", FileAttribute.Normal)) < 1 Then
             Try
@@ -94,7 +93,7 @@ Friend Class ImageSize
             Catch
             End Try
         End If
-        Dim sIniCulture As String = wini.GetINIValue(appdata & "\ScanAttach\ScanAttach.ini", "Culture", "Language")
+        Dim sIniCulture As String = INIWrapper.GetINIValue(appdata & "\ScanAttach\ScanAttach.ini", "Culture", "Language")
         ' The INI setting overrides the system language and is not checked against the list; it
         ' must be a name CultureInfo accepts.
         If sIniCulture <> "" And sIniCulture <> sUICulture Then sUICulture = sIniCulture

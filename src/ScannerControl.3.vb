@@ -15,8 +15,6 @@ Partial Public Class ScannerControl
     Private Sub ScannerControl_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
         Try
-            Dim inistuff As INIWrapper
-            inistuff = New INIWrapper
             Dim myAppDataFolder As String
             myAppDataFolder = System.Environment.GetFolderPath(System.Environment.SpecialFolder.LocalApplicationData)
 
@@ -115,8 +113,6 @@ Partial Public Class ScannerControl
             INIWrapper.WriteINIValue(myAppDataFolder & "\ScanAttach\ScanAttach.ini", "Size", "Width", Me.Width.ToString)
             INIWrapper.WriteINIValue(myAppDataFolder & "\ScanAttach\ScanAttach.ini", "Size", "Height", Me.Height.ToString)
             INIWrapper.WriteINIValue(myAppDataFolder & "\ScanAttach\ScanAttach.ini", "FileName", "Val", Txtname.Text.ToString)
-            inistuff = Nothing
-            myAppDataFolder = Nothing
 
             ' This shares the Try with the writes above, so a failed write skips the skin shutdown
             ' and dispose.
@@ -190,8 +186,6 @@ Partial Public Class ScannerControl
             chkIfUseADF.Checked = True
 
             'create the files needed if they don't already exist
-            Dim inistuff As INIWrapper
-            inistuff = New INIWrapper
 
             ' The EULA dialog shows when the ini is missing or lacks ACCEPTED=YES. Acceptance is
             ' judged only by re-reading the ini after the dialog closes.

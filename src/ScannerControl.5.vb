@@ -25,7 +25,6 @@ Partial Public Class ScannerControl
             toolStripMenuItem1.Click, toolStripMenuItem2.Click, toolStripMenuItem3.Click, toolStripMenuItem4.Click, toolStripMenuItem9.Click, toolStripMenuItem8.Click, toolStripMenuItem7.Click, toolStripMenuItem5.Click, toolStripMenuItem6.Click, office2007SilverToolStripMenuItem.Click
         Dim item As ToolStripMenuItem = DirectCast(sender, ToolStripMenuItem)
         Dim objStyle As SkinSoft.OSSkin.SkinStyle
-        Dim objINI As INIWrapper
         Dim sINIFolder As String
 
         Select Case CStr(item.Tag)
@@ -82,7 +81,6 @@ Partial Public Class ScannerControl
         'save setting in local application folder
 
         Try
-            objINI = New INIWrapper
             sINIFolder = System.Environment.GetFolderPath(System.Environment.SpecialFolder.LocalApplicationData)
             ' An empty result from Dir is taken to mean the ScanAttach folder is absent. A failing
             ' MkDir only shows a message, and the INI write below is still attempted.
@@ -114,7 +112,6 @@ Partial Public Class ScannerControl
     ''' </summary>
     Private Sub cbLanguage_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbLanguage.SelectedIndexChanged
         Dim strKey As String
-        Dim objINI As INIWrapper
         Dim sINIFolder As String
 
 
@@ -126,7 +123,6 @@ Partial Public Class ScannerControl
                 sUICulture = strKey
                 ApplyUICulture()
                 ''save setting in local application folder
-                objINI = New INIWrapper
                 sINIFolder = System.Environment.GetFolderPath(System.Environment.SpecialFolder.LocalApplicationData)
                 If Len(Dir(sINIFolder + "\ScanAttach", FileAttribute.Directory)) < 1 Then
                     ' Directory does not exist

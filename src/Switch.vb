@@ -26,7 +26,6 @@ Friend Class Switch
         ' setting it throws.
         cmbImage2.SelectedIndex = 1
 
-        Dim objINI As INIWrapper
         Dim sINIFolder As String
         htUICultures = New Hashtable
         htUICultures.Clear()
@@ -46,7 +45,6 @@ Friend Class Switch
 
         End If
 
-        objINI = New INIWrapper
         sINIFolder = System.Environment.GetFolderPath(System.Environment.SpecialFolder.LocalApplicationData)
         If Len(Dir(sINIFolder + "\ScanAttach", FileAttribute.Directory)) < 1 Then
             ' Directory does not exist
